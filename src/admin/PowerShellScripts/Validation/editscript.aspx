@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="editscript.aspx.vb" Inherits="admin_powershellscripts_validation_editscript" ViewStateEncryptionMode="Always" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="editscript.aspx.vb" Inherits="admin_powershellscripts_validation_editscript" ViewStateEncryptionMode="Always" %>
 <%@ Register Assembly="Telerik.Web.UI" Namespace="Telerik.Web.UI" TagPrefix="telerik" %>
 
 <!DOCTYPE html>
@@ -29,7 +29,18 @@
         }
     </style>
         <script>
+            //Carry the editor's text in the postback of the Save link
+            function ProcessSave() {
+                document.getElementById("HiddenScript").value = editor.getValue();
+            }
 
+            //Ctrl-S saves as the Save link does, in place of the browser's own save
+            $(document).keydown(function (e) {
+                if (e.ctrlKey && e.which == 83) {
+                    e.preventDefault();
+                    document.getElementById("SaveButton").click();
+                }
+            });
         </script>
 
     <telerik:RadCodeBlock ID="RadCodeBlock2" runat="server">
@@ -40,7 +51,7 @@
         function InsertVariable()
         {
             ScriptVariables = $find("<%= ScriptVariables.ClientID %>");
-            myeditor.insert(ScriptVariables.get_selectedItem().get_value());
+            editor.insert(ScriptVariables.get_selectedItem().get_value());
         }
     </script>
     </telerik:RadCodeBlock>
