@@ -10,6 +10,7 @@ Public Class EditScriptTests
     Implements IDisposable
 
     Private Shared ReadOnly Site As String = Environment.GetEnvironmentVariable("SITE")
+    Private Shared ReadOnly Page As String = Site & "/admin/PowerShellScripts/Validation/editscript.aspx?ScriptName="
     Private Shared ReadOnly Folder As String = Path.Combine(AppContext.BaseDirectory, "../../../../src/App_Data/PowerShellScripts/Validation")
     Private ReadOnly Driver As ChromeDriver
     Private ReadOnly Wait As WebDriverWait
@@ -29,13 +30,12 @@ Public Class EditScriptTests
     Private Function Open(ByVal name As String, ByVal text As String, Optional ByVal popup As Boolean = False) As String
         Dim script = Path.Combine(Folder, name & ".ps1")
         File.WriteAllText(script, text)
-        Dim url = Site & "/admin/PowerShellScripts/Validation/editscript.aspx?ScriptName=" & name
         If popup Then
             Driver.Navigate().GoToUrl(Site & "/App_Themes/stylesheet-8000.css")
-            Driver.ExecuteScript("window.open(arguments[0])", url)
+            Driver.ExecuteScript("window.open(arguments[0])", Page & name)
             Driver.SwitchTo().Window(Driver.WindowHandles(1))
         Else
-            Driver.Navigate().GoToUrl(url)
+            Driver.Navigate().GoToUrl(Page & name)
         End If
         Wait.Until(Function(d) CBool(Driver.ExecuteScript("return document.readyState == 'complete'")))
         Return script
@@ -55,8 +55,12 @@ Public Class EditScriptTests
 
     <Fact>
     Public Sub OpensTheNamedScriptInTheEditor()
-        Open("OpenTest", "Write-Output ""[HostName]""" & vbLf & "# <done>")
-        Assert.Equal("Write-Output ""[HostName]""" & vbLf & "# <done>", EditorText())
+        Dim text = "Write-Output ""[HostName]""" & vbLf & "# <done>"
+        Open("OpenTest", text)
+        Assert.Equal(text, EditorText())
+        'A name that leaves the scripts' folder is taken within it
+        Driver.Navigate().GoToUrl(Page & "../OpenTest")
+        Assert.Equal(text, EditorText())
     End Sub
 
     <Fact>
@@ -85,5 +89,15 @@ Public Class EditScriptTests
         Call New Actions(Driver).KeyDown(Keys.Control).SendKeys("s").KeyUp(Keys.Control).Perform()
         WaitUntilClosed()
         Assert.Equal("$Ok = '[UserName]'" & vbCrLf & "Write-Output $Ok", File.ReadAllText(script))
+    End Sub
+
+    <Fact>
+    Public Sub SaveLinkInAWindowThatStaysOpenShowsTheSavedText()
+        Dim script = Open("StayOpenTest", "Write-Output True")
+        Driver.ExecuteScript("editor.setValue('Write-Output False'); window.beforeSave = true")
+        Driver.FindElement(By.Id("SaveButton")).Click()
+        Wait.Until(Function(d) CBool(Driver.ExecuteScript("return !window.beforeSave && document.readyState == 'complete'")))
+        Assert.Equal("Write-Output False", File.ReadAllText(script))
+        Assert.Equal("Write-Output False", EditorText())
     End Sub
 End Class
