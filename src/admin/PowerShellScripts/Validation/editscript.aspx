@@ -145,8 +145,8 @@
                 var WindowHeight = parseInt(top.self.innerHeight * .8);
                 var WindowWidth = parseInt(top.self.innerWidth * .8);
 
-                $("#editor").height(parseInt(WindowHeight - 225));
-                $("#editor").width(parseInt(WindowWidth - 50));
+                $("#editor").height(WindowHeight - 225);
+                $("#editor").width(WindowWidth - 50);
 
                 //Give the editor focus so we can capture Ctrl-S
                 editor.focus();
