@@ -50,8 +50,7 @@
 
         function InsertVariable()
         {
-            ScriptVariables = $find("<%= ScriptVariables.ClientID %>");
-            editor.insert(ScriptVariables.get_selectedItem().get_value());
+            editor.insert($find("<%= ScriptVariables.ClientID %>").get_selectedItem().get_value());
         }
     </script>
     </telerik:RadCodeBlock>
